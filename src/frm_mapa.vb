@@ -75,4 +75,37 @@ Public Class frm_mapa
 
     End Sub
 
+    Public Sub leeValorOmision()
+
+        Dim fileName, linea, clave As String
+        Dim valor() As String
+        Try
+
+            fileName = "c:\docs\temp\browser.txt"
+
+            ' One "name = value" a line, as guardaValorOmision writes them.
+            For Each linea In My.Computer.FileSystem.ReadAllText(fileName).Split(vbLf)
+                If linea.Contains("=") Then
+                    clave = linea.Split("=")(0).Trim
+                    valor = linea.Split("=")(1).Trim.Split(",")
+
+                    Select Case clave
+                        Case "size"
+                            frmSize = New Size(valor(0), valor(1))
+                            Me.Size = frmSize
+                        Case "position"
+                            frmPosition = New Point(valor(0), valor(1))
+                            Me.StartPosition = FormStartPosition.Manual
+                            Me.Location = frmPosition
+                        Case "state"
+                            Me.WindowState = [Enum].Parse(GetType(FormWindowState), valor(0))
+                    End Select
+                End If
+            Next
+
+        Catch ex As Exception
+        End Try
+
+    End Sub
+
 End Class
