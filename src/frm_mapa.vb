@@ -3,7 +3,7 @@ Public Class frm_mapa
     Dim frmSize As Size
     Dim frmPosition As Point
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frm_mapa_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim visor, titulo As String
         Dim x, y, an, al As Integer
         Dim argumentos As New ArrayList
