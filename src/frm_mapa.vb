@@ -5,7 +5,7 @@ Public Class frm_mapa
 
     Private Sub frm_mapa_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim visor, titulo As String
-        Dim x, y, an, al As Integer
+        Dim x, y As Integer
         Dim argumentos As New ArrayList
 
         visor = "Browser"

@@ -7,7 +7,7 @@ Namespace My
                 Exit Sub
             End If
             ' Load later assigns this same first argument to the title again.
-            My.Forms.frm_mapa.Text = e.CommandLine(0).ToString
+            My.Forms.frm_mapa.Text = e.CommandLine(0)
         End Sub
 
     End Class
