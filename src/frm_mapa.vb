@@ -4,12 +4,12 @@ Public Class frm_mapa
     Dim frmPosition As Point
 
     Private Sub frm_mapa_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim visor, titulo As String
+        Dim titulo, pagina As String
         Dim x, y As Integer
         Dim argumentos As New ArrayList
 
-        visor = "Browser"
-        titulo = "C:\docs\temp\map.html"
+        titulo = "Browser"
+        pagina = "C:\docs\temp\map.html"
         ' Runs before the arguments are read, so launch values are applied after it.
         Call leeValorOmision()
 
@@ -18,8 +18,8 @@ Public Class frm_mapa
         Next
 
         ' Argument order: title, page, x, y, height, width.
-        If argumentos.Count >= 1 Then visor = argumentos(0)
-        If argumentos.Count >= 2 Then titulo = argumentos(1)
+        If argumentos.Count >= 1 Then titulo = argumentos(0)
+        If argumentos.Count >= 2 Then pagina = argumentos(1)
         ' A non-numeric value here throws on implicit conversion.
         If argumentos.Count >= 3 Then x = argumentos(2)
         If argumentos.Count >= 4 Then y = argumentos(3)
@@ -32,8 +32,8 @@ Public Class frm_mapa
             Me.Location = New Point(x, y)
         End If
 
-        Me.Text = visor
-        Me.WebBrowser1.Navigate(titulo, False)
+        Me.Text = titulo
+        Me.WebBrowser1.Navigate(pagina, False)
 
     End Sub
 
